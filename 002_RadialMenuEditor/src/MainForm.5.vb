@@ -55,9 +55,9 @@ Partial Public Class MainForm
             ' MenuTanquesEspecificos. The outline image, nation icon and nation name all come from
             ' that same entry.
             If selectedTanque.Tipo = "Tanque" AndAlso selectedTanque.Indice >= 0 Then
-                Me.picContornoTanque.Load(Me.Ruta("\Contornos\" & Me.MiMenu.MenuTanquesEspecificos.Item(selectedTanque.Indice).NombreArchivoTanque, ""))
-                Me.picNacion.Load(Me.Ruta("\Iconos\" & Me.MiMenu.MenuTanquesEspecificos.Item(selectedTanque.Indice).Nacion & ".png", ""))
-                Me.lblNacion.Text = Me.Texto_ES(Me.MiMenu.MenuTanquesEspecificos.Item(selectedTanque.Indice).Nacion)
+                Me.picContornoTanque.Load(Me.Ruta("\Contornos\" & Me.MiMenu.MenuTanquesEspecificos(selectedTanque.Indice).NombreArchivoTanque, ""))
+                Me.picNacion.Load(Me.Ruta("\Iconos\" & Me.MiMenu.MenuTanquesEspecificos(selectedTanque.Indice).Nacion & ".png", ""))
+                Me.lblNacion.Text = Me.Texto_ES(Me.MiMenu.MenuTanquesEspecificos(selectedTanque.Indice).Nacion)
                 Me.lblCmdsAlias.Visible = True
                 Me.cmbCmdsAlias.Visible = True
                 Me.btnCmdMostrarAlias.Visible = True
@@ -423,10 +423,10 @@ Partial Public Class MainForm
         If Me.RbTipo_Mapa.Checked = True Then
             ' The map combo's SelectedIndex is used directly as the MenuMapas index, so both must
             ' list maps in the same order and a map must be selected.
-            NuevaLong = Me.MiMenu.MenuMapas.Item(Me.cmbMapas.SelectedIndex).ComandosMapa.Length
-            ReDim Preserve Me.MiMenu.MenuMapas.Item(Me.cmbMapas.SelectedIndex).ComandosMapa(NuevaLong)
-            Me.MiMenu.MenuMapas.Item(Me.cmbMapas.SelectedIndex).ComandosMapa(NuevaLong).Titulo = Titulo
-            Me.MiMenu.MenuMapas.Item(Me.cmbMapas.SelectedIndex).ComandosMapa(NuevaLong).Texto = Texto
+            NuevaLong = Me.MiMenu.MenuMapas(Me.cmbMapas.SelectedIndex).ComandosMapa.Length
+            ReDim Preserve Me.MiMenu.MenuMapas(Me.cmbMapas.SelectedIndex).ComandosMapa(NuevaLong)
+            Me.MiMenu.MenuMapas(Me.cmbMapas.SelectedIndex).ComandosMapa(NuevaLong).Titulo = Titulo
+            Me.MiMenu.MenuMapas(Me.cmbMapas.SelectedIndex).ComandosMapa(NuevaLong).Texto = Texto
 
         End If
         If Me.RbTipo_HotKeys.Checked = True Then
