@@ -177,8 +177,8 @@ namespace ModelBuilder {
             // "vehicles" in front, names the game's original primitives file.
             primitivesName = "vehicles" + path.Replace("\\", "/").Split(new string[] { prefix }, StringSplitOptions.None)[1].Replace(".visual_processed", "");
             // Inserts primitivesName right after the root element's opening tag, which depends on
-            // FormatXml's CRLF line breaks and two-space indent.
-            return data.Replace(".visual_processed>\r\n", ".visual_processed>\r\n  <primitivesName>" + primitivesName + "</primitivesName>\r\n");
+            // FormatXml's line breaks (Environment.NewLine) and two-space indent.
+            return data.Replace(".visual_processed>" + Environment.NewLine, ".visual_processed>" + Environment.NewLine + "  <primitivesName>" + primitivesName + "</primitivesName>" + Environment.NewLine);
         }
     }
 }
