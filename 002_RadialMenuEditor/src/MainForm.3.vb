@@ -308,7 +308,10 @@ Partial Public Class MainForm
         'Busco el item a elminar del listbox
         For TP As Integer = Me.cmbEspecificoTanques.Items.Count - 1 To 0 Step -1
             If DirectCast(Me.cmbEspecificoTanques.Items(TP), ListItemTanque).NombreTanque = NombreAlias Then
-                Me.cmbEspecificoTanques.Items.Remove(Me.cmbEspecificoTanques.SelectedItem)
+                ' The header is selected first: under Mono, removing the selected item raises
+                ' SelectedIndexChanged with nothing selected, which the menu code cannot show.
+                Me.cmbEspecificoTanques.SelectedIndex = 0
+                Me.cmbEspecificoTanques.Items.RemoveAt(TP)
                 Exit For
             Else
                 MiItemAliasTanque2 = Me.cmbEspecificoTanques.Items(TP)
@@ -391,11 +394,13 @@ Partial Public Class MainForm
             For ComandoX = 0 To UBound(MiMenu.MenuTanquesEspecificos)
                 ' A tank entry is written when it has any real command or an alias, or when its
                 ' list item is of type "Alias". That keeps user-created aliases in the file even
-                ' while they are still empty.
+                ' while they are still empty. Slots of tanks with no outline image have no name and
+                ' no list item, so the list item is looked up for named entries only.
                 If Not EstaVacio(Me.MiMenu.MenuTanquesEspecificos(ComandoX).ComandosComunes) Or _
                     Not EstaVacio(Me.MiMenu.MenuTanquesEspecificos(ComandoX).ComandosEquipo) Or _
                     Not EstaVacio(Me.MiMenu.MenuTanquesEspecificos(ComandoX).ComandosEnemigo) Or _
                     Me.MiMenu.MenuTanquesEspecificos(ComandoX).AliasTanque <> "" Or _
+                    Me.MiMenu.MenuTanquesEspecificos(ComandoX).NombreTanque IsNot Nothing AndAlso _
                     DirectCast(Me.cmbEspecificoTanques.Items(Me.cmbEspecificoTanques.FindString(Me.MiMenu.MenuTanquesEspecificos(ComandoX).NombreTanque)), ListItemTanque).Tipo = "Alias" Then
                     writer.WriteStartElement(Me.MiMenu.MenuTanquesEspecificos(ComandoX).NombreTanque)
                     ' When a tank points to an alias, only the Alias element is written and its

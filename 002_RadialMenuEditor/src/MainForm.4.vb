@@ -101,9 +101,9 @@ Partial Public Class MainForm
 
         Try
 
-            ' With no backslash InStrRev returns 0 and the whole string comes back. Example:
-            ' "C:\Iconos\Yes.png" gives "Yes.png".
-            Return Mid(RutaCompleta, InStrRev(RutaCompleta, "\", -1, CompareMethod.Text) + 1)
+            ' With no directory separator ("\" on Windows) InStrRev returns 0 and the whole string
+            ' comes back. Example: "C:\Iconos\Yes.png" gives "Yes.png".
+            Return Mid(RutaCompleta, InStrRev(RutaCompleta, IO.Path.DirectorySeparatorChar, -1, CompareMethod.Text) + 1)
 
         Catch ex As Exception
 
@@ -182,6 +182,9 @@ Partial Public Class MainForm
 
             ' Controla el divertimento de ponr c:\\archivo
             If Mid(Ruta, 4, 1) = "\" Then Ruta = Carpeta & Archivo
+
+            ' Every "\" becomes the system's own separator, so the path also opens under Mono.
+            Ruta = Ruta.Replace("\"c, IO.Path.DirectorySeparatorChar)
 
         Catch ex As Exception
 
