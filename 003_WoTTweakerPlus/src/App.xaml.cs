@@ -13,16 +13,14 @@ namespace WoTTweakerPlus
         private const string ResourcePrefix = "WoTTweakerPlus.Resources.";
 
         /// <summary>
-        /// The game's version folder under res_mods, read once at start.
+        /// The folder under res_mods that paths.xml names, or "" when that folder does not exist;
+        /// read once at start.
         /// </summary>
-        public static readonly string fullVersion = VersionFolder();
+        public static readonly string fullVersion = ModelBuilder.Utils.gameVersion(Folder.CurrentFolder);
 
-        /// <summary>
-        /// The folder under res_mods that paths.xml names, or "" when that folder does not exist.
-        /// </summary>
         public static string VersionFolder()
         {
-            return ModelBuilder.Utils.gameVersion(Folder.CurrentFolder);
+            return fullVersion;
         }
 
         /// <summary>
