@@ -277,6 +277,9 @@ Public Class TrabajosTests
                 Assert.Equal("Vacio", f.Texto_ES("SinConfiguracion"))
                 Assert.NotNull(f.btnIdioma.BackgroundImage)
                 Assert.Equal("Attack!", f.lblCmd0.Text)
+                Assert.Equal("Guardar comando", f.btnGuardarComando.Text)
+                f.CambiarES_EN(f, EventArgs.Empty)
+                Assert.Equal("Save command", f.btnGuardarComando.Text)
             End Using
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = Cultura
@@ -292,6 +295,7 @@ Public Class TrabajosTests
             Assert.Equal(New Drawing.Point(8, 3), f.boxAcercade.Location)
             Assert.False(f.boxTipo.Visible)
             Assert.Equal(f.Texto_ES("TituloApp"), f.lblAcercade1.Text)
+            Assert.Equal(File.ReadAllText(f.Ruta("Changelog.txt", "")).Trim, f.txtActualizaciones.Text)
             f.btnSalirAcercade.PerformClick()
             Assert.False(f.boxAcercade.Visible)
             Assert.True(f.boxTipo.Visible)
