@@ -7,10 +7,17 @@ namespace WoTTweakerPlus
     {
         public static MainWindow MWindow;
 
+        private static bool _inProgress;
+
         /// <summary>
-        /// Set while a tweak writes or removes its files.
+        /// Set while a tweak writes or removes its files; setting it applies TryEnable, so the check
+        /// boxes stay disabled until the tweak's completion clears it.
         /// </summary>
-        public static bool InProgress;
+        public static bool InProgress
+        {
+            get { return _inProgress; }
+            set { _inProgress = value; TryEnable(); }
+        }
 
         /// <summary>
         /// One flag for each tweak, set once its state has been read into its check box.
@@ -36,8 +43,8 @@ namespace WoTTweakerPlus
 
         /// <summary>
         /// Shows a fading text beside checkBox telling the tweak's new state: true when its change is
-        /// in place (an effect taken out, preload on). textOff and textOn replace the default texts;
-        /// offset moves the text right.
+        /// in place (an effect taken out, preload on). The text is App.xaml's string under the key
+        /// name + "On" or name + "Off"; textOn and textOff name other keys. offset moves the text right.
         /// </summary>
         public static void CreateFader(string name, CheckBox checkBox, object state, string textOff = null, string textOn = null, int offset = 0)
         {
@@ -48,7 +55,7 @@ namespace WoTTweakerPlus
                 Margin = new Thickness(offset, 0, 0, 0),
                 IsHitTestVisible = false
             };
-            fader.MyFadingText.Text = (bool)state ? textOn ?? name + " on" : textOff ?? name + " off";
+            fader.MyFadingText.Text = (string)Application.Current.FindResource((bool)state ? textOn ?? name + "On" : textOff ?? name + "Off");
             Grid.SetRow(fader, Grid.GetRow(checkBox));
             Grid.SetColumn(fader, 1);
             MWindow.MainGrid.Children.Add(fader);
