@@ -72,7 +72,8 @@ namespace ModelBuilder {
             foreach (FileInfo package in vehiclePackages.Concat(sharedPackages).Where(pkg => !pkg.Name.EndsWith("_hd.pkg") && !pkg.Name.Contains("_hd-part"))) {
                 string packagePath = wotPath + "/res/packages/" + package.Name;
                 Console.WriteLine("Processing " + package.Name);
-                IEnumerable<ZipArchiveEntry> entries = ZipFile.Open(packagePath, ZipArchiveMode.Read).Entries.Where(e =>
+                ZipArchive archive = ZipFile.Open(packagePath, ZipArchiveMode.Read);
+                IEnumerable<ZipArchiveEntry> entries = archive.Entries.Where(e =>
                     e.FullName.StartsWith("vehicles/") &&
                     e.FullName.Contains("/normal/lod") &&
                     !e.FullName.Contains("/_skin/") &&
@@ -99,6 +100,7 @@ namespace ModelBuilder {
                         }
                     }
                 });
+                archive.Dispose();
             }
         }
 
