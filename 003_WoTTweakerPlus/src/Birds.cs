@@ -28,6 +28,7 @@ namespace WoTTweakerPlus
 
         private static void GetFiles()
         {
+            Files.Clear();
             ZipFile file = new ZipFile(Folder.CurrentFolder + @"\res\packages\shared_content.pkg");
             // Keeps only entries under the birds prefix whose names contain a model or visual
             // extension.
@@ -40,6 +41,7 @@ namespace WoTTweakerPlus
                 // Windows res_mods path.
                 Files.Add(Folder.CurrentFolder + @"\res_mods\" + App.VersionFolder() + @"\" + e.Name.Replace("/", @"\"));
             }
+            file.Close();
         }
 
         public static bool SetState(bool enable)
@@ -78,7 +80,7 @@ namespace WoTTweakerPlus
                     }
                     // Removes each model folder once it is empty so enabling leaves no bare
                     // folders behind.
-                    if (folder != null && Directory.GetFileSystemEntries(folder).Length == 0)
+                    if (folder != null && Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
                     {
                         Directory.Delete(folder);
                     }
@@ -100,12 +102,12 @@ namespace WoTTweakerPlus
             // The parent folders are trimmed from the inside out, since a folder can only be
             // deleted once its children are gone.
             string path = Folder.CurrentFolder + @"\res_mods\" + App.VersionFolder() + @"\content\Environment";
-            if (Directory.GetFileSystemEntries(path).Length == 0)
+            if (Directory.Exists(path) && Directory.GetFileSystemEntries(path).Length == 0)
             {
                 Directory.Delete(path);
             }
             path = Folder.CurrentFolder + @"\res_mods\" + App.VersionFolder() + @"\content";
-            if (Directory.GetFileSystemEntries(path).Length == 0)
+            if (Directory.Exists(path) && Directory.GetFileSystemEntries(path).Length == 0)
             {
                 Directory.Delete(path);
             }
@@ -116,6 +118,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
             Ui.CreateFader("Birds", Ui.MWindow.ChkBirds, e.Result);
         }
 
@@ -135,7 +138,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // The checkbox shows birds enabled, the inverse of the overrides being in place.
-            Ui.MWindow.ChkBirds.IsChecked = !(bool)e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkBirds.IsChecked = !(bool)e.Result;
             Ui.ControlStates.Birds = true;
             Ui.TryEnable();
         }

@@ -18,7 +18,7 @@ namespace WoTTweakerPlus
         #region Fields
 
         /// <summary>
-        /// Filled only by GetFiles from GetState, and appended to on every call.
+        /// Filled only by GetFiles from GetState, anew on every call.
         /// </summary>
         private static readonly List<ZipEntry> ZipEntries = new List<ZipEntry>();
         private static readonly ZipFile zipFile = new ZipFile(Folder.CurrentFolder + @"\res\packages\particles.pkg");
@@ -30,6 +30,8 @@ namespace WoTTweakerPlus
 
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             // && binds tighter than ||. Every particles/Tank/tank_collision_ entry matches even
             // under hangar. The hangar exclusion applies to the Environment entries only.
             foreach (var x in zipFile.Cast<object>().Where(obj => !((ZipEntry)obj).Name.Contains("/hangar/") && ((ZipEntry)obj).Name.StartsWith("particles/Environment") || ((ZipEntry)obj).Name.StartsWith("particles/Tank/tank_collision_")).Select(obj => (ZipEntry)obj))
@@ -81,7 +83,7 @@ namespace WoTTweakerPlus
                     if (File.Exists(f))
                         File.Delete(f);
                     // Removes each file's folder as soon as it empties.
-                    if (d != null && Directory.GetFileSystemEntries(d).Length == 0)
+                    if (d != null && Directory.Exists(d) && Directory.GetFileSystemEntries(d).Length == 0)
                         Directory.Delete(d);
                 }
             }
@@ -103,10 +105,10 @@ namespace WoTTweakerPlus
             // Environment is removed before particles, because a parent folder can only empty
             // after its child is gone.
             string directory = Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\particles\Environment";
-            if (Directory.GetFileSystemEntries(directory).Length == 0)
+            if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 Directory.Delete(directory);
             directory = Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\particles";
-            if (Directory.GetFileSystemEntries(directory).Length == 0)
+            if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 Directory.Delete(directory);
             e.Result = false;
         }
@@ -114,6 +116,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
             Ui.CreateFader("Destructions", Ui.MWindow.ChkDestructions, e.Result);
         }
 
@@ -131,7 +134,8 @@ namespace WoTTweakerPlus
 
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
-            Ui.MWindow.ChkDestructions.IsChecked = !(bool)e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkDestructions.IsChecked = !(bool)e.Result;
             Ui.ControlStates.Destructions = true;
             Ui.TryEnable();
         } 

@@ -15,7 +15,7 @@ namespace WoTTweakerPlus
     {
         /// <summary>
         /// Target paths under res_mods, in the same order as ZipEntries. Both lists are filled only
-        /// by GetFiles, which appends on every call.
+        /// by GetFiles, anew on every call.
         /// </summary>
         private static readonly List<string> Files = new List<string>();
         private static readonly List<ZipEntry> ZipEntries = new List<ZipEntry>();
@@ -48,6 +48,8 @@ namespace WoTTweakerPlus
         /// </summary>
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             foreach (ZipEntry entry in zipFile.Cast<object>()
                 .Where(obj => Prefixes.Any(((ZipEntry) obj).Name.StartsWith))
                 .Select(obj => (ZipEntry) obj))
@@ -109,7 +111,7 @@ namespace WoTTweakerPlus
                     {
                         // Only the file's own folder is pruned here. Parent folders are left to
                         // DeleteEmptyTree.
-                        if (Directory.GetFileSystemEntries(folder).Length == 0)
+                        if (Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
                         {
                             Directory.Delete(folder);
                         }
@@ -157,6 +159,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
 
             Ui.CreateFader("Exhaust", Ui.MWindow.ChkExhaust, e.Result);
         }
@@ -178,7 +181,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // Inverted because a ticked box means the effect is shown.
-            Ui.MWindow.ChkExhaust.IsChecked = !(bool) e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkExhaust.IsChecked = !(bool) e.Result;
 
             // Marks this control as loaded so TryEnable can decide on enabling the UI.
             Ui.ControlStates.Exhaust = true;

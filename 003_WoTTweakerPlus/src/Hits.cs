@@ -34,6 +34,8 @@ namespace WoTTweakerPlus
         /// </summary>
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             foreach (ZipEntry entry in zipFile.Cast<object>()
                 .Where(obj => ((ZipEntry) obj).Name.StartsWith("particles/Shells_Eff") &&
                               Prefixes.Any(((ZipEntry) obj).Name.ToLower().Contains))
@@ -93,7 +95,7 @@ namespace WoTTweakerPlus
 
                     if (folder != null)
                     {
-                        if (Directory.GetFileSystemEntries(folder).Length == 0)
+                        if (Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
                         {
                             Directory.Delete(folder);
                         }
@@ -105,7 +107,7 @@ namespace WoTTweakerPlus
 
                 // Only particles is pruned here. Shells_Eff subfolders go only through the
                 // per-file folder check above.
-                if (Directory.GetFileSystemEntries(directory).Length == 0)
+                if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 {
                     Directory.Delete(directory);
                 }
@@ -147,6 +149,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
 
             Ui.CreateFader("Explosions", Ui.MWindow.ChkExplosions, e.Result);
         }
@@ -167,7 +170,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // The box is ticked when the effect is shown, so Result is inverted.
-            Ui.MWindow.ChkExplosions.IsChecked = !(bool) e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkExplosions.IsChecked = !(bool) e.Result;
 
             // Flags this control as loaded for TryEnable.
             Ui.ControlStates.Explosions = true;
@@ -199,6 +203,8 @@ namespace WoTTweakerPlus
         /// </summary>
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             foreach (ZipEntry entry in zipFile.Cast<object>()
                 .Where(obj => ((ZipEntry) obj).Name.StartsWith("particles/Shells_Eff") &&
                               Prefixes.Any(((ZipEntry) obj).Name.Contains))
@@ -258,7 +264,7 @@ namespace WoTTweakerPlus
 
                     if (folder != null)
                     {
-                        if (Directory.GetFileSystemEntries(folder).Length == 0)
+                        if (Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
                         {
                             Directory.Delete(folder);
                         }
@@ -270,7 +276,7 @@ namespace WoTTweakerPlus
 
                 // Prunes particles only when it is empty, after the per-file folders have been
                 // handled.
-                if (Directory.GetFileSystemEntries(directory).Length == 0)
+                if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 {
                     Directory.Delete(directory);
                 }
@@ -311,6 +317,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
 
             Ui.CreateFader("TankHit", Ui.MWindow.ChkTankHit, e.Result);
         }
@@ -331,7 +338,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // Ticked means the effect is on, which is the inverse of Result.
-            Ui.MWindow.ChkTankHit.IsChecked = !(bool) e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkTankHit.IsChecked = !(bool) e.Result;
 
             Ui.ControlStates.TankHit = true;
             Ui.TryEnable();
@@ -368,6 +376,8 @@ namespace WoTTweakerPlus
         /// </summary>
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             foreach (ZipEntry entry in zipFile.Cast<object>()
                 .Where(obj => ((ZipEntry) obj).Name.StartsWith("particles/Tank/destruction") &&
                               Prefixes.Any(((ZipEntry) obj).Name.Contains))
@@ -426,7 +436,7 @@ namespace WoTTweakerPlus
 
                     if (folder != null)
                     {
-                        if (Directory.GetFileSystemEntries(folder).Length == 0)
+                        if (Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
                         {
                             Directory.Delete(folder);
                         }
@@ -438,14 +448,14 @@ namespace WoTTweakerPlus
 
                 // Tank must be removed before particles, since a remaining Tank folder keeps
                 // particles non-empty.
-                if (Directory.GetFileSystemEntries(directory).Length == 0)
+                if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 {
                     Directory.Delete(directory);
                 }
 
                 directory = Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\particles";
 
-                if (Directory.GetFileSystemEntries(directory).Length == 0)
+                if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 {
                     Directory.Delete(directory);
                 }
@@ -486,6 +496,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
 
             Ui.CreateFader("TankDestruction", Ui.MWindow.ChkTankDestruction, e.Result);
         }
@@ -506,7 +517,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // The box is ticked when effects are on, so Result is inverted.
-            Ui.MWindow.ChkTankDestruction.IsChecked = !(bool) e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkTankDestruction.IsChecked = !(bool) e.Result;
 
             Ui.ControlStates.TankDestruction = true;
             Ui.TryEnable();

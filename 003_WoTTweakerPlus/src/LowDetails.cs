@@ -107,6 +107,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
             Ui.CreateFader(
                 "LowDetails",
                 Ui.MWindow.ChkLowDetails,
@@ -134,7 +135,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // Inverted: the box is checked when the bundled files are not all present.
-            Ui.MWindow.ChkLowDetails.IsChecked = !(bool)e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkLowDetails.IsChecked = !(bool)e.Result;
             // Marks this control's state as known before TryEnable runs.
             Ui.ControlStates.LowDetails = true;
             Ui.TryEnable();

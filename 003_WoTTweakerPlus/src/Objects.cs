@@ -20,7 +20,7 @@ namespace WoTTweakerPlus
 
         /// <summary>
         /// Filled only by GetFiles, which runs from GetState, so a toggle relies on GetState having
-        /// run first. Each GetFiles call appends again.
+        /// run first. Each GetFiles call fills them anew.
         /// </summary>
         private static readonly List<ZipEntry> ZipEntries = new List<ZipEntry>();
         private static readonly ZipFile zipFile = new ZipFile(Folder.CurrentFolder + @"\res\packages\particles.pkg");
@@ -33,6 +33,8 @@ namespace WoTTweakerPlus
 
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             // Keeps entries under particles/Shells_Eff whose lowercased name contains a prefix,
             // e.g. "particles/Shells_Eff/StoneHit_a.xml".
             foreach (var x in zipFile.Cast<object>().Where(obj => ((ZipEntry)obj).Name.StartsWith("particles/Shells_Eff") && Prefixes.Any(((ZipEntry)obj).Name.ToLower().Contains)).Select(obj => (ZipEntry)obj))
@@ -89,7 +91,7 @@ namespace WoTTweakerPlus
                         File.Delete(f);
                     // Removes the file's folder once it is empty, so no empty mod folders are left
                     // behind.
-                    if (d != null && Directory.GetFileSystemEntries(d).Length == 0)
+                    if (d != null && Directory.Exists(d) && Directory.GetFileSystemEntries(d).Length == 0)
                         Directory.Delete(d);
                 }
             }
@@ -110,7 +112,7 @@ namespace WoTTweakerPlus
             }
             string directory = Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\particles";
             // Deletes the particles folder only when nothing else is left in it.
-            if (Directory.GetFileSystemEntries(directory).Length == 0)
+            if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 Directory.Delete(directory);
             e.Result = false;
         }
@@ -119,6 +121,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
             Ui.CreateFader("Objects", Ui.MWindow.ChkObjects, e.Result);
         }
 
@@ -137,7 +140,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // The box is checked when any mod file is missing.
-            Ui.MWindow.ChkObjects.IsChecked = !(bool)e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkObjects.IsChecked = !(bool)e.Result;
             Ui.ControlStates.Objects = true;
             Ui.TryEnable();
         } 

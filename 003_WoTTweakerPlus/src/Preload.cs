@@ -25,6 +25,7 @@ namespace WoTTweakerPlus
             {
                 _resources = App.GetResourcesUnder("Multicore").ToList();
             }
+            _nodes.Clear();
             _nodes.Add("guns");
             _nodes.Add("explosions");
             _nodes.Add("GUI");
@@ -51,8 +52,7 @@ namespace WoTTweakerPlus
             status = status && (infoNode.InnerText.Trim() == "true");
 
             // With _nodes empty the loop is skipped and only enforcePreloads decides the result;
-            // each GetResources call appends the ten names again, so duplicates only repeat the
-            // same check.
+            // each GetResources call fills it with the ten names again.
             foreach (string node in _nodes)
             {
                 // Matches the project whose name equals the node after normalize-space, so

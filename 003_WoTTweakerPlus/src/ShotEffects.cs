@@ -27,6 +27,8 @@ namespace WoTTweakerPlus
 
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             // Keeps only package entries whose name starts with a listed prefix; each match gives
             // one entry and one matching target path at the same index.
             foreach (ZipEntry obj in zipFile.Cast<object>().Where(obj => Prefixes.Any(((ZipEntry) obj).Name.StartsWith)).Select(obj => (ZipEntry) obj))
@@ -74,7 +76,7 @@ namespace WoTTweakerPlus
                     }
                     // Checks every file's folder after the delete, so a folder is removed as soon
                     // as its last file is gone. Only the direct parent is removed here.
-                    if (folderPath != null && Directory.GetFileSystemEntries(folderPath).Length == 0)
+                    if (folderPath != null && Directory.Exists(folderPath) && Directory.GetFileSystemEntries(folderPath).Length == 0)
                     {
                         Directory.Delete(folderPath);
                     }
@@ -110,14 +112,14 @@ namespace WoTTweakerPlus
             var folder = Folder.CurrentFolder + "\\res_mods\\" +
                                App.fullVersion + "\\" +
                                "particles\\Tank";
-            if (Directory.GetFileSystemEntries(folder).Length == 0)
+            if (Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
             {
                 Directory.Delete(folder);
             }
             folder = Folder.CurrentFolder + "\\res_mods\\" +
                                App.fullVersion + "\\" +
                                "particles";
-            if (Directory.GetFileSystemEntries(folder).Length == 0)
+            if (Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
             {
                 Directory.Delete(folder);
             }
@@ -128,6 +130,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
             Ui.CreateFader("ShotEffects", Ui.MWindow.ChkShotEffects, e.Result, null, null, 0);
         }
 
@@ -147,7 +150,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // The checkbox means "effects off", so it is the inverse of the result.
-            Ui.MWindow.ChkShotEffects.IsChecked = !(bool)e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkShotEffects.IsChecked = !(bool)e.Result;
             Ui.ControlStates.ShotEffects = true;
             Ui.TryEnable();
         }

@@ -97,6 +97,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
             Ui.CreateFader("TreeWind", Ui.MWindow.ChkTreeWind, e.Result);
         }
 
@@ -120,7 +121,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // Checked when any resource is missing or differs in size.
-            Ui.MWindow.ChkTreeWind.IsChecked = !(bool)e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkTreeWind.IsChecked = !(bool)e.Result;
             Ui.ControlStates.TreeWind = true;
             Ui.TryEnable();
         } 

@@ -1,3 +1,4 @@
+using System.ComponentModel;
 using System.Windows;
 using System.Windows.Controls;
 
@@ -39,6 +40,16 @@ namespace WoTTweakerPlus
             MWindow.MainGrid.IsEnabled = !InProgress && s.Intro && s.Birds && s.Explosions && s.TankHit && s.TankDestruction &&
                                          s.Destructions && s.Objects && s.Exhaust && s.ShotEffects && s.WreckSmoke &&
                                          s.LowDetails && s.TreeWind && s.Preload;
+        }
+
+        /// <summary>
+        /// Shows the error of a tweak's worker that threw; true then, and its Result must not be read.
+        /// </summary>
+        public static bool Failed(RunWorkerCompletedEventArgs e)
+        {
+            if (e.Error != null)
+                MessageBox.Show(MWindow, e.Error.Message, MWindow.Title, MessageBoxButton.OK, MessageBoxImage.Error);
+            return e.Error != null;
         }
 
         /// <summary>

@@ -27,11 +27,13 @@ namespace WoTTweakerPlus
                                                        };
 
         /// <summary>
-        /// Appends to ZipEntries and Files on every call. The two lists stay index-aligned, one
+        /// Fills ZipEntries and Files anew on every call. The two lists stay index-aligned, one
         /// target path per entry.
         /// </summary>
         private static void GetFiles()
         {
+            ZipEntries.Clear();
+            Files.Clear();
             foreach (ZipEntry entry in zipFile.Cast<object>()
                 .Where(obj => Prefixes.Any(((ZipEntry) obj).Name.StartsWith))
                 .Select(obj => (ZipEntry) obj))
@@ -89,7 +91,7 @@ namespace WoTTweakerPlus
 
                     if (folder != null)
                     {
-                        if (Directory.GetFileSystemEntries(folder).Length == 0)
+                        if (Directory.Exists(folder) && Directory.GetFileSystemEntries(folder).Length == 0)
                         {
                             Directory.Delete(folder);
                         }
@@ -101,14 +103,14 @@ namespace WoTTweakerPlus
 
                 // Removes the particles\Tank folder and then particles, each only when empty. Tank
                 // must go first, or particles would still contain it.
-                if (Directory.GetFileSystemEntries(directory).Length == 0)
+                if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 {
                     Directory.Delete(directory);
                 }
 
                 directory = Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\particles";
 
-                if (Directory.GetFileSystemEntries(directory).Length == 0)
+                if (Directory.Exists(directory) && Directory.GetFileSystemEntries(directory).Length == 0)
                 {
                     Directory.Delete(directory);
                 }
@@ -170,6 +172,7 @@ namespace WoTTweakerPlus
         {
             Ui.InProgress = false;
             Ui.TryEnable();
+            if (Ui.Failed(e)) return;
 
             Ui.CreateFader("WreckSmoke", Ui.MWindow.ChkWreckSmoke, e.Result);
         }
@@ -190,7 +193,8 @@ namespace WoTTweakerPlus
         private static void worker_GetStateCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             // A ticked box means the effect is on, which is the opposite of Result.
-            Ui.MWindow.ChkWreckSmoke.IsChecked = !(bool) e.Result;
+            if (!Ui.Failed(e))
+                Ui.MWindow.ChkWreckSmoke.IsChecked = !(bool) e.Result;
 
             Ui.ControlStates.WreckSmoke = true;
             Ui.TryEnable();
