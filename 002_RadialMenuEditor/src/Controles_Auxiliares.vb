@@ -28,7 +28,7 @@ End Class
 
 ''' <summary>
 ''' Entry of the vehicle combo. Tipo "Alias" marks the only entries that can be renamed or removed,
-''' and ToString gives the name that FindString matches.
+''' and ToString gives the name that FindStringExact matches.
 ''' </summary>
 Public Class ListItemTanque
     Private mNombreTanque As String

@@ -221,8 +221,9 @@ Partial Public Class MainForm
     End Function
 
     Public Sub CargarArchivoRuta()
+        Dim streamReader As StreamReader = Nothing
         Try
-            Dim streamReader As New StreamReader(Ruta("ruta.txt", ""))
+            streamReader = New StreamReader(Ruta("ruta.txt", ""))
             Dim RutaMirar As String = streamReader.ReadLine()
             ' An empty ruta.txt makes ReadLine return Nothing. The Trim call then throws, and the
             ' Catch clears the path and shows ERR14.
@@ -237,6 +238,7 @@ Partial Public Class MainForm
             streamReader.Close()
             streamReader.Dispose()
         Catch ex As Exception
+            If streamReader IsNot Nothing Then streamReader.Close()
             RutaRadialMenuXML = ""
             MsgBox(Texto_ES("ERR14") & vbCrLf & vbCrLf & ex.Message.ToString, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), TituloApp)
 

@@ -146,8 +146,11 @@ Partial Public Class MainForm
     ''' </summary>
     Public Sub FixArchivoConfigXML(ByVal Ruta As String)
         If File.Exists(Ruta) Then
-            Dim reader As New StreamReader(Ruta)
+            ' The file is read in the encoding that GuardarConfigXML writes, unless a byte order mark
+            ' names another, and is written back in the same one.
+            Dim reader As New StreamReader(Ruta, Encoding.Default)
             Dim ContenidoFichero As String = reader.ReadToEnd()
+            Dim Codificacion As Encoding = reader.CurrentEncoding
             Dim arreglado As Boolean
             arreglado = False
             ContenidoFichero = ContenidoFichero.Replace("<!--", "<!$$")
@@ -167,7 +170,7 @@ Partial Public Class MainForm
             ' below reads the unrepaired file.
             If arreglado Then
                 If MsgBox(Texto_ES("FIX"), MsgBoxStyle.YesNo, TituloApp) = MsgBoxResult.Yes Then
-                    Dim writer As New StreamWriter(Ruta)
+                    Dim writer As New StreamWriter(Ruta, False, Codificacion)
                     writer.Write(ContenidoFichero)
                     writer.Close()
                     writer.Dispose()
@@ -210,12 +213,12 @@ Partial Public Class MainForm
                             Case "Ping"
                                 Menu(ComandoX).Ping = HermanoFila.ChildNodes(0).Value
                             Case "Variants"
-                                ' The array is sized from the child count, and each child's first
-                                ' text node fills one variant in document order.
+                                ' The array is sized from the child count, and each child's text
+                                ' fills one variant in document order; an empty one gives "".
                                 ReDim Menu(ComandoX).Variantes(HermanoFila.ChildNodes.Count - 1)
                                 PararirXIndex = 0
                                 For Each fila2 As XmlNode In HermanoFila.ChildNodes
-                                    Menu(ComandoX).Variantes(PararirXIndex) = fila2.FirstChild.Value
+                                    Menu(ComandoX).Variantes(PararirXIndex) = fila2.InnerText
                                     PararirXIndex += 1
                                 Next
                             Case "NoRandomChoice"
@@ -278,14 +281,13 @@ Partial Public Class MainForm
                 Me.MiMenu.MenuTanquesEspecificos(TX).NombreTanque = NombreAliasNuevo
             End If
         Next
-        ' FindString matches the first item that starts with the text, ignoring case. The old name
-        ' must not be a prefix of an earlier item.
-        MiItemAliasTanque2 = Me.cmbEspecificoTanques.Items(Me.cmbEspecificoTanques.FindString(NombreAliasViejo))
+        ' FindStringExact matches the item with the old name, ignoring case.
+        MiItemAliasTanque2 = Me.cmbEspecificoTanques.Items(Me.cmbEspecificoTanques.FindStringExact(NombreAliasViejo))
         ' A new item replaces the old one so the combo shows the new text, while Tipo and Indice
         ' stay unchanged.
         MiItemAliasTanque = New ListItemTanque(NombreAliasNuevo, MiItemAliasTanque2.Tipo, MiItemAliasTanque2.Indice)
-        Me.cmbEspecificoTanques.Items(Me.cmbEspecificoTanques.FindString(NombreAliasViejo)) = MiItemAliasTanque
-        Me.cmbCmdsAlias.Items(Me.cmbCmdsAlias.FindString(NombreAliasViejo)) = NombreAliasNuevo
+        Me.cmbEspecificoTanques.Items(Me.cmbEspecificoTanques.FindStringExact(NombreAliasViejo)) = MiItemAliasTanque
+        Me.cmbCmdsAlias.Items(Me.cmbCmdsAlias.FindStringExact(NombreAliasViejo)) = NombreAliasNuevo
         Me.cmbCmdsAlias.Refresh()
     End Sub
 
@@ -331,7 +333,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub GuardarConfigXML(ByVal Ruta As String)
-        Dim writer As XmlTextWriter
+        Dim writer As XmlTextWriter = Nothing
         Dim ComandoX As Integer
         Dim PararirXIndex As Integer
         Try
@@ -401,7 +403,7 @@ Partial Public Class MainForm
                     Not EstaVacio(Me.MiMenu.MenuTanquesEspecificos(ComandoX).ComandosEnemigo) Or _
                     Me.MiMenu.MenuTanquesEspecificos(ComandoX).AliasTanque <> "" Or _
                     Me.MiMenu.MenuTanquesEspecificos(ComandoX).NombreTanque IsNot Nothing AndAlso _
-                    DirectCast(Me.cmbEspecificoTanques.Items(Me.cmbEspecificoTanques.FindString(Me.MiMenu.MenuTanquesEspecificos(ComandoX).NombreTanque)), ListItemTanque).Tipo = "Alias" Then
+                    DirectCast(Me.cmbEspecificoTanques.Items(Me.cmbEspecificoTanques.FindStringExact(Me.MiMenu.MenuTanquesEspecificos(ComandoX).NombreTanque)), ListItemTanque).Tipo = "Alias" Then
                     writer.WriteStartElement(Me.MiMenu.MenuTanquesEspecificos(ComandoX).NombreTanque)
                     ' When a tank points to an alias, only the Alias element is written and its
                     ' own command lists are not saved.
@@ -432,6 +434,7 @@ Partial Public Class MainForm
             writer.Close()
 
         Catch ex As Exception
+            If writer IsNot Nothing Then writer.Close()
             MsgBox(Texto_ES("ERR04") & vbNewLine & ex.Message, MsgBoxStyle.Critical, TituloApp)
         End Try
     End Sub
@@ -484,6 +487,8 @@ Partial Public Class MainForm
             End If
         Catch ex As Exception
             MsgBox(Texto_ES("ERR05") & vbNewLine & ex.Message, MsgBoxStyle.Critical, TituloApp)
+            ' The save stops here, since the elements of this group may be left open.
+            Throw
         End Try
     End Sub
 

@@ -219,10 +219,12 @@ Partial Public Class MainForm
 #Region " Eventos "
 
     Private Sub cmbIconos_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbIconos.SelectedIndexChanged
+        If picIcono.Image IsNot Nothing Then picIcono.Image.Dispose()
         picIcono.Image = CargarIcono(cmbIconos.Text)
     End Sub
 
     Private Sub cmbIcoMiniMapa_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbIcoMiniMapa.SelectedIndexChanged
+        If picIconoMinimapa.Image IsNot Nothing Then picIconoMinimapa.Image.Dispose()
         picIconoMinimapa.Image = CargarIcono(cmbIcoMiniMapa.Text)
     End Sub
 
@@ -840,9 +842,9 @@ Partial Public Class MainForm
 
                 End If
 
-                ' An empty alias selects "NO ALIAS". FindString matches a prefix ignoring case and
-                ' returns -1 when nothing matches, which clears the selection.
-                cmbCmdsAlias.SelectedIndex = cmbCmdsAlias.FindString( _
+                ' An empty alias selects "NO ALIAS". FindStringExact matches the whole name ignoring
+                ' case and returns -1 when nothing matches, which clears the selection.
+                cmbCmdsAlias.SelectedIndex = cmbCmdsAlias.FindStringExact( _
                  IIf(MiMenu.MenuTanquesEspecificos(LI.Indice).AliasTanque = "", _
                   "NO ALIAS", MiMenu.MenuTanquesEspecificos(LI.Indice).AliasTanque))
 

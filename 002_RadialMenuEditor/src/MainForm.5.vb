@@ -20,6 +20,9 @@ Partial Public Class MainForm
             Me.boxMapas.Visible = False
             Me.boxVacio2.Visible = False
             Me.boxRadial.Visible = True
+            Me.RbCmds_Comunes.Visible = True
+            Me.RbCmds_Equipo.Visible = True
+            Me.RbCmds_Enemigo.Visible = True
             Me.boxHotkeys.Visible = False
             Me.lstHotkeys.SelectedIndices.Clear()
         End If
@@ -35,6 +38,9 @@ Partial Public Class MainForm
             Me.boxMapas.Visible = False
             Me.boxVacio2.Visible = False
             Me.boxRadial.Visible = True
+            Me.RbCmds_Comunes.Visible = True
+            Me.RbCmds_Equipo.Visible = True
+            Me.RbCmds_Enemigo.Visible = True
             Me.boxHotkeys.Visible = False
             Me.lstHotkeys.SelectedIndices.Clear()
 

@@ -148,6 +148,9 @@ Partial Public Class MainForm
             ElseIf i > 5 Then
                 RemoveAt(Menu, i)
                 Exit Sub
+            Else
+                BorrarDetallesComando(Menu, i)
+                Exit Sub
             End If
         End If
         ' Passing the element ByRef makes the edits land in the array element itself.
@@ -203,13 +206,13 @@ Partial Public Class MainForm
     Public Function LeerHotkey(ByVal Hotkey As String) As String
         ' The Tag is cleared first so that a command without a hotkey leaves no main key behind.
         txtHotKeys.Tag = ""                                                 'Guardaremos esta Hotkey en este Tag
+        chkHKCtrl.Checked = False : chkHKAlt.Checked = False : chkHKShift.Checked = False : chkHKRight.Checked = False '(Vaciamos todos los checkbox)
         If Hotkey Is Nothing Then Return "No Hotkey"                        'Llamamos sin Hotkey
         ' The hotkey is stored as modifiers and the main key joined by '+'. One shared "Right"
         ' checkbox covers all modifiers, so "KEY_RCONTROL+KEY_LSHIFT+KEY_F" checks Ctrl, Shift and
         ' Right.
         Dim Lista() As String = Hotkey.Split("+"c)                          'Spliteamos por los +
         Dim Cadena As String                                                'Item de la lista
-        chkHKCtrl.Checked = False : chkHKAlt.Checked = False : chkHKShift.Checked = False : chkHKRight.Checked = False '(Vaciamos todos los checkbox)
         For Each Cadena In Lista                                            'Recorremos la lista spliteada
             Select Case Cadena
                 Case "KEY_LCONTROL"

@@ -13,8 +13,11 @@ Partial Public Class MainForm
         ' resource lookups go by CurrentUICulture, so the two must agree.
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo(Cambio)
         System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(Cambio)
-        ' InitializeComponent adds every designer control again. Clearing first keeps the form
-        ' from holding two copies of each control.
+        ' InitializeComponent adds every designer control again. Disposing and clearing first keeps
+        ' the form from holding two copies of each control.
+        For Each Hijo As Control In Me.Controls.Cast(Of Control).ToArray()
+            Hijo.Dispose()
+        Next
         Me.Controls.Clear()
         InitializeComponent()
         ' Dropping the menu before the load handler runs discards unsaved edits. That loss is what
@@ -350,12 +353,11 @@ Partial Public Class MainForm
                 Not EstaVacio(MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEnemigo) Then
 
                 If MsgBox(Texto_ES("AsignarAlias"), MsgBoxStyle.YesNo, TituloApp) = MsgBoxResult.Yes Then
-                    ' Upper bound 5 gives six default-valued slots. The one array is assigned to
-                    ' all three lists.
+                    ' Upper bound 5 gives six default-valued slots. Each list gets its own array.
                     vacio = New Comandos(5) {}
                     MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosComunes = vacio
-                    MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEquipo = vacio
-                    MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEnemigo = vacio
+                    MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEquipo = vacio.Clone()
+                    MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEnemigo = vacio.Clone()
                     MiMenu.MenuTanquesEspecificos(MiTanque.Indice).AliasTanque = CType(cmbCmdsAlias.SelectedItem, String)
                 Else
                     'Si da que no no cambia el alias
@@ -365,8 +367,8 @@ Partial Public Class MainForm
 
                 vacio = New Comandos(5) {}
                 MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosComunes = vacio
-                MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEquipo = vacio
-                MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEnemigo = vacio
+                MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEquipo = vacio.Clone()
+                MiMenu.MenuTanquesEspecificos(MiTanque.Indice).ComandosEnemigo = vacio.Clone()
                 MiMenu.MenuTanquesEspecificos(MiTanque.Indice).AliasTanque = CType(cmbCmdsAlias.SelectedItem, String)
 
             End If

@@ -92,9 +92,9 @@ Partial Public Class MainForm
 
         End If
 
-        ' FindString matches the first item whose text begins with the name, ignoring case. If the
-        ' alias already existed, the existing entry is selected instead.
-        Me.cmbEspecificoTanques.SelectedIndex = Me.cmbEspecificoTanques.FindString(NombreTanque)
+        ' FindStringExact matches the item with this name, ignoring case. If the alias already
+        ' existed, the existing entry is selected instead.
+        Me.cmbEspecificoTanques.SelectedIndex = Me.cmbEspecificoTanques.FindStringExact(NombreTanque)
 
     End Sub
 
@@ -128,7 +128,7 @@ Partial Public Class MainForm
 
         ' If the rename was refused, this selects the alias that already has the new name. A
         ' failed match gives -1 and clears the selection.
-        Me.cmbEspecificoTanques.SelectedIndex = Me.cmbEspecificoTanques.FindString(NombreNuevo)
+        Me.cmbEspecificoTanques.SelectedIndex = Me.cmbEspecificoTanques.FindStringExact(NombreNuevo)
 
         SeleccionActual = Nothing
 
@@ -164,7 +164,7 @@ Partial Public Class MainForm
         ' Index -1 (nothing selected) and index 0 both stop here.
         If Me.cmbCmdsAlias.SelectedIndex <= 0 Then Exit Sub
 
-        PosAlias = Me.cmbEspecificoTanques.FindString(CStr(Me.cmbCmdsAlias.SelectedItem))
+        PosAlias = Me.cmbEspecificoTanques.FindStringExact(CStr(Me.cmbCmdsAlias.SelectedItem))
 
         ' A result of -1 (not found) or 0 (the first entry) is never selected.
         If PosAlias <= 0 Then Exit Sub

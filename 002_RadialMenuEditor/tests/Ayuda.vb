@@ -14,6 +14,22 @@ Friend Module Ayuda
         Return f
     End Function
 
+    ''' <summary>Runs Accion and closes each message box that it brings up, so that a test reaching one fails instead of waiting for a click; returns how many came up.</summary>
+    Friend Function CerrandoMensajes(ByVal Accion As Action) As Integer
+        Dim Cerrados As Integer = 0
+        Using Reloj As New Timer With {.Interval = 300}
+            AddHandler Reloj.Tick, Sub()
+                                       For Each Ventana As Form In Application.OpenForms.Cast(Of Form).Where(Function(v) TypeOf v IsNot MainForm).ToArray
+                                           Ventana.Close()
+                                           Cerrados += 1
+                                       Next
+                                   End Sub
+            Reloj.Start()
+            Accion()
+        End Using
+        Return Cerrados
+    End Function
+
     ''' <summary>Raises a control's protected OnMouseDown, OnKeyDown or OnKeyUp, as the mouse or the keyboard does.</summary>
     Friend Sub Disparar(ByVal c As Control, ByVal Metodo As String, ByVal e As EventArgs)
         GetType(Control).GetMethod(Metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {e})

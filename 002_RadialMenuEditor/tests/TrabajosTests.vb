@@ -12,6 +12,14 @@ Public Class TrabajosTests
             Assert.NotNull(f.picPing.Image)
             Assert.Equal({"Back to base"}, f.cmbRbCmd6.Items.Cast(Of String).ToArray)
         End Using
+        ' An empty variant stops neither the rest of its command list nor the load.
+        Dim Origen As String = Path.GetTempFileName()
+        File.WriteAllText(Origen, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "RadialMenu.xml")).Replace("<Variant>I need help</Variant>", "<Variant />"))
+        Dim g As MainForm = Nothing
+        Assert.Equal(0, CerrandoMensajes(Sub() g = AbrirEditor(, Origen)))
+        Using g
+            Assert.Equal({"Back to base"}, g.cmbRbCmd6.Items.Cast(Of String).ToArray)
+        End Using
     End Sub
 
     <Fact>
@@ -39,6 +47,13 @@ Public Class TrabajosTests
             f.RbTipo_HotKeys.PerformClick()
             Assert.True(f.boxHotkeys.Visible)
             Assert.Equal({"KEY_LALT+KEY_T", "KEY_MOUSE2"}, f.lstHotkeys.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray)
+
+            ' A tank with an alias hides the three command lists; the general menu shows them again.
+            f.RbTipo_Especifico.PerformClick()
+            Elegir(f.cmbEspecificoTanques, "KV1")
+            Assert.False(f.RbCmds_Equipo.Visible)
+            f.RbTipo_General.PerformClick()
+            Assert.True(f.RbCmds_Equipo.Visible)
         End Using
     End Sub
 
@@ -190,20 +205,38 @@ Public Class TrabajosTests
 
     <Fact>
     Public Sub AddsRenamesAssignsJumpsToAndRemovesAnAlias()
-        Using f = AbrirEditor()
+        Dim Copia As String = Nothing
+        Using f = AbrirEditor(Copia)
             f.RbTipo_Especifico.PerformClick()
             f.AnadirAlias("Scouts")
-            f.EditarAlias("Scouts", "Raiders")
+            ' "KV" begins the name of the tank KV1, listed before the aliases.
+            f.EditarAlias("Scouts", "KV")
             Assert.Equal(-1, f.cmbEspecificoTanques.FindStringExact("Scouts"))
             Elegir(f.cmbEspecificoTanques, "PzIV")
-            Elegir(f.cmbCmdsAlias, "Raiders")
+            Elegir(f.cmbCmdsAlias, "KV")
             f.btnCmdMostrarAlias.PerformClick()
-            Assert.Equal("Raiders", f.cmbEspecificoTanques.Text)
-            f.QuitarAlias("Raiders")
-            Assert.Equal(-1, f.cmbEspecificoTanques.FindStringExact("Raiders"))
+            Assert.Equal("KV", f.cmbEspecificoTanques.Text)
+            f.GuardarConfigXML(Copia)
+            Assert.NotNull(Nodo(Copia, "/RadialMenu.xml/TankSpecificCommands/KV"))
+            ' "Heav" begins the alias Heavies, listed before it.
+            f.EditarAlias("KV", "Heav")
+            Elegir(f.cmbEspecificoTanques, "KV1")
+            Elegir(f.cmbEspecificoTanques, "PzIV")
+            Assert.Equal("Heav", f.cmbCmdsAlias.Text)
+            f.QuitarAlias("Heav")
+            Assert.Equal(-1, f.cmbEspecificoTanques.FindStringExact("Heav"))
             Assert.Equal(0, f.cmbEspecificoTanques.SelectedIndex)
             Elegir(f.cmbEspecificoTanques, "PzIV")
             Assert.Equal("NO ALIAS", f.cmbCmdsAlias.Text)
+            ' Each of the three lists that the alias emptied is its own.
+            f.RbCmd0.PerformClick()
+            f.txtTitulo.Text = "Charge"
+            f.txtTexto.Text = "Charge!"
+            Elegir(f.cmbIconos, "ATTACK")
+            f.btnGuardarComando.PerformClick()
+            Assert.Equal("Charge", f.lblCmd0.Text)
+            f.RbCmds_Equipo.PerformClick()
+            Assert.NotEqual("Charge", f.lblCmd0.Text)
             Elegir(f.cmbEspecificoTanques, "KV1")
             Assert.Equal("Heavies", f.cmbCmdsAlias.Text)
         End Using
