@@ -79,8 +79,8 @@ Partial Public Class MainForm
                 Dim NodoAlias As XmlNode
                 Dim NodoPadre As XmlNode
                 Dim NodoTanque As XmlNode
-                Dim bol As Integer
-                Dim bol2 As Integer
+                Dim PosTanque As Integer
+                Dim PosAlias As Integer
 
                 Me.cmbCmdsAlias.Items.Clear()
                 Me.cmbCmdsAlias.Items.Add("NO ALIAS")
@@ -88,21 +88,21 @@ Partial Public Class MainForm
                 For Each NodoAlias In arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands")
                     For Each NodoPadre In NodoAlias
                         NodoTanque = NodoPadre 'el nombre del tanque o alias
-                        bol = ExisteTanque(NodoTanque.Name)
-                        If bol >= 0 Then
+                        PosTanque = ExisteTanque(NodoTanque.Name)
+                        If PosTanque >= 0 Then
                             If NodoTanque.FirstChild IsNot Nothing Then
                                 ' A tank whose first child is Alias only points to another entry.
                                 ' The tank's InnerText is stored as the alias name, which equals
                                 ' the Alias text when that is its sole child.
                                 If NodoTanque.FirstChild.Name = "Alias" Then
-                                    Me.MiMenu.MenuTanquesEspecificos(bol).AliasTanque = NodoTanque.InnerText
+                                    Me.MiMenu.MenuTanquesEspecificos(PosTanque).AliasTanque = NodoTanque.InnerText
                                 Else
                                     ' The XPath is built from the tank name, so names must be
                                     ' valid XML element names. A name with "/" or spaces breaks
                                     ' the query.
-                                    RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(bol).NombreTanque & "/CommonCommands/Command"), MiMenu.MenuTanquesEspecificos(bol).ComandosComunes)
-                                    RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(bol).NombreTanque & "/TeamCommands/Command"), MiMenu.MenuTanquesEspecificos(bol).ComandosEquipo)
-                                    RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(bol).NombreTanque & "/EnemyCommands/Command"), MiMenu.MenuTanquesEspecificos(bol).ComandosEnemigo)
+                                    RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(PosTanque).NombreTanque & "/CommonCommands/Command"), MiMenu.MenuTanquesEspecificos(PosTanque).ComandosComunes)
+                                    RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(PosTanque).NombreTanque & "/TeamCommands/Command"), MiMenu.MenuTanquesEspecificos(PosTanque).ComandosEquipo)
+                                    RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(PosTanque).NombreTanque & "/EnemyCommands/Command"), MiMenu.MenuTanquesEspecificos(PosTanque).ComandosEnemigo)
                                 End If
                             End If
                         Else
@@ -110,10 +110,10 @@ Partial Public Class MainForm
                             AnadirAlias(NodoTanque.Name)
                             ' AnadirAlias appends at the end of the array, so the new entry is
                             ' always the last index.
-                            bol2 = Me.MiMenu.MenuTanquesEspecificos.Length - 1
-                            RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(bol2).NombreTanque & "/CommonCommands/Command"), MiMenu.MenuTanquesEspecificos(bol2).ComandosComunes)
-                            RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(bol2).NombreTanque & "/TeamCommands/Command"), MiMenu.MenuTanquesEspecificos(bol2).ComandosEquipo)
-                            RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(bol2).NombreTanque & "/EnemyCommands/Command"), MiMenu.MenuTanquesEspecificos(bol2).ComandosEnemigo)
+                            PosAlias = Me.MiMenu.MenuTanquesEspecificos.Length - 1
+                            RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(PosAlias).NombreTanque & "/CommonCommands/Command"), MiMenu.MenuTanquesEspecificos(PosAlias).ComandosComunes)
+                            RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(PosAlias).NombreTanque & "/TeamCommands/Command"), MiMenu.MenuTanquesEspecificos(PosAlias).ComandosEquipo)
+                            RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/TankSpecificCommands/" & Me.MiMenu.MenuTanquesEspecificos(PosAlias).NombreTanque & "/EnemyCommands/Command"), MiMenu.MenuTanquesEspecificos(PosAlias).ComandosEnemigo)
                         End If
                     Next
                 Next
@@ -126,8 +126,8 @@ Partial Public Class MainForm
 
                 ' The hotkey array is sized exactly to the file's count. With no hotkey commands
                 ' it becomes an empty array and the loop below does nothing.
-                ReDim Me.MiMenu.HotHeys(arbol.SelectNodes("/RadialMenu.xml/HotkeyOnlyCommands/Command").Count - 1)
-                RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/HotkeyOnlyCommands/Command"), Me.MiMenu.HotHeys)
+                ReDim Me.MiMenu.HotKeys(arbol.SelectNodes("/RadialMenu.xml/HotkeyOnlyCommands/Command").Count - 1)
+                RecorrerHermanos(arbol.SelectNodes("/RadialMenu.xml/HotkeyOnlyCommands/Command"), Me.MiMenu.HotKeys)
 
             End If
             Return True
@@ -181,7 +181,7 @@ Partial Public Class MainForm
 
     Public Sub RecorrerHermanos(ByVal Nodo As XmlNodeList, ByRef Menu() As Comandos)
         Dim ComandoX As Integer = 0
-        Dim PararirXIndex As Integer = 0
+        Dim IndiceVariante As Integer = 0
         Try
             For Each Fila As XmlNode In Nodo
 
@@ -216,10 +216,10 @@ Partial Public Class MainForm
                                 ' The array is sized from the child count, and each child's text
                                 ' fills one variant in document order; an empty one gives "".
                                 ReDim Menu(ComandoX).Variantes(HermanoFila.ChildNodes.Count - 1)
-                                PararirXIndex = 0
+                                IndiceVariante = 0
                                 For Each fila2 As XmlNode In HermanoFila.ChildNodes
-                                    Menu(ComandoX).Variantes(PararirXIndex) = fila2.InnerText
-                                    PararirXIndex += 1
+                                    Menu(ComandoX).Variantes(IndiceVariante) = fila2.InnerText
+                                    IndiceVariante += 1
                                 Next
                             Case "NoRandomChoice"
                                 Menu(ComandoX).NoAleatorio = HermanoFila.ChildNodes(0).Value
@@ -249,22 +249,22 @@ Partial Public Class MainForm
     End Function
 
     Public Sub AnadirAlias(ByVal NombreAlias As String)
-        Dim placeholder As Integer
+        Dim PosAlias As Integer
         ' The new entry goes at index Length, one past the current end, and starts with six slots
         ' (0 to 5) in each list.
-        placeholder = Me.MiMenu.MenuTanquesEspecificos.Length
-        ReDim Preserve Me.MiMenu.MenuTanquesEspecificos(placeholder)
-        Me.MiMenu.MenuTanquesEspecificos(placeholder).NombreTanque = NombreAlias
-        ReDim Me.MiMenu.MenuTanquesEspecificos(placeholder).ComandosComunes(5)
-        ReDim Me.MiMenu.MenuTanquesEspecificos(placeholder).ComandosEquipo(5)
-        ReDim Me.MiMenu.MenuTanquesEspecificos(placeholder).ComandosEnemigo(5)
+        PosAlias = Me.MiMenu.MenuTanquesEspecificos.Length
+        ReDim Preserve Me.MiMenu.MenuTanquesEspecificos(PosAlias)
+        Me.MiMenu.MenuTanquesEspecificos(PosAlias).NombreTanque = NombreAlias
+        ReDim Me.MiMenu.MenuTanquesEspecificos(PosAlias).ComandosComunes(5)
+        ReDim Me.MiMenu.MenuTanquesEspecificos(PosAlias).ComandosEquipo(5)
+        ReDim Me.MiMenu.MenuTanquesEspecificos(PosAlias).ComandosEnemigo(5)
         ' The header item is added once, before the first alias.
         If Me.cmbEspecificoTanques.FindString("<<<-- ALIAS -->>>") < 0 Then
             Me.cmbEspecificoTanques.Items.Add(New ListItemTanque("<<<-- ALIAS -->>>", "cabecera", -1))
         End If
         ' Indice stores the array position so the combo item can find its entry in
         ' MenuTanquesEspecificos.
-        Me.cmbEspecificoTanques.Items.Add(New ListItemTanque(NombreAlias, "Alias", placeholder))
+        Me.cmbEspecificoTanques.Items.Add(New ListItemTanque(NombreAlias, "Alias", PosAlias))
         Me.cmbCmdsAlias.Items.Add(NombreAlias)
     End Sub
 
@@ -335,7 +335,6 @@ Partial Public Class MainForm
     Public Sub GuardarConfigXML(ByVal Ruta As String)
         Dim writer As XmlTextWriter = Nothing
         Dim ComandoX As Integer
-        Dim PararirXIndex As Integer
         Try
             'Declaro el characterset encoding para saber lo que hay
             writer = New XmlTextWriter(Ruta, System.Text.Encoding.Default)
@@ -428,7 +427,7 @@ Partial Public Class MainForm
 
             writer.WriteFullEndElement()
 
-            GuardarNodo(writer, "HotkeyOnlyCommands", Me.MiMenu.HotHeys)
+            GuardarNodo(writer, "HotkeyOnlyCommands", Me.MiMenu.HotKeys)
 
             writer.WriteFullEndElement()
             writer.Close()
@@ -440,14 +439,14 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub GuardarNodo(ByVal xml As XmlTextWriter, ByVal Titulo As String, ByRef Menu() As Comandos)
-        Dim nAleatorio As Boolean
+        Dim MenuVacio As Boolean
         Try
             If Menu Is Nothing Then
                 Exit Sub
             Else
                 ' A group whose slots are all unset is left out of the file entirely.
-                nAleatorio = EstaVacio(Menu)
-                If nAleatorio = False Then
+                MenuVacio = EstaVacio(Menu)
+                If MenuVacio = False Then
                     xml.WriteStartElement(Titulo)
 
                     For Fila As Integer = 0 To UBound(Menu)
@@ -475,7 +474,7 @@ Partial Public Class MainForm
                             ' Cooldown is written only when positive. Zero means no cooldown and
                             ' the element is left out.
                             If Menu(Fila).Retardo > 0 Then xml.WriteElementString("Cooldown", Menu(Fila).Retardo)
-                        ElseIf nAleatorio = False Then
+                        ElseIf MenuVacio = False Then
                             xml.WriteElementString("Title", Texto_ES("SinConfiguracion"))
                         End If
                         xml.WriteFullEndElement()

@@ -60,14 +60,14 @@ Partial Public Class MainForm
         If RbTipo_HotKeys.Checked Then
             If Borrar Then
                 If lstHotkeys.SelectedIndices.Count < 1 Then Exit Sub
-                ' Only the first selected row is considered. Row order equals HotHeys order
+                ' Only the first selected row is considered. Row order equals HotKeys order
                 ' because CargarHotkeys fills the list in array order.
-                If MsgBox(Texto_ES("BorrarHotkey") & vbCrLf & vbCrLf & lstHotkeys.SelectedItems.Item(0).Text & vbCrLf & lstHotkeys.SelectedItems.Item(0).SubItems(1).Text, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then RemoveAt(MiMenu.HotHeys, lstHotkeys.SelectedIndices.Item(0))
+                If MsgBox(Texto_ES("BorrarHotkey") & vbCrLf & vbCrLf & lstHotkeys.SelectedItems.Item(0).Text & vbCrLf & lstHotkeys.SelectedItems.Item(0).SubItems(1).Text, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then RemoveAt(MiMenu.HotKeys, lstHotkeys.SelectedIndices.Item(0))
             Else
-                GuardarDetallesComando(MiMenu.HotHeys, lstHotkeys.SelectedIndices.Item(0))
+                GuardarDetallesComando(MiMenu.HotKeys, lstHotkeys.SelectedIndices.Item(0))
             End If
             ' The list is rebuilt after every save or delete so that row indices again match
-            ' HotHeys indices.
+            ' HotKeys indices.
             CargarHotkeys()
             BotonesModoHotkey(True)
         End If
@@ -80,7 +80,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub MostrarDetallesComandoRB(ByVal Menu() As Comandos)
-        Dim Rb As RadioButton = (From xtrolvr In boxRadial.Controls.OfType(Of RadioButton)() Where xtrolvr.Checked).FirstOrDefault
+        Dim Rb As RadioButton = (From Boton In boxRadial.Controls.OfType(Of RadioButton)() Where Boton.Checked).FirstOrDefault
         Dim i As Integer
         ' The last character of the checked button's name is its slot, so RbCmd0..RbCmd6 give
         ' 0..6. A RadioButton inside boxRadial must be checked here.
@@ -92,7 +92,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub GuardarDetallesComandoRB(ByRef Menu() As Comandos)
-        Dim Rb As RadioButton = (From xtrolvr In boxRadial.Controls.OfType(Of RadioButton)() Where xtrolvr.Checked).FirstOrDefault
+        Dim Rb As RadioButton = (From Boton In boxRadial.Controls.OfType(Of RadioButton)() Where Boton.Checked).FirstOrDefault
         Dim i As Integer
         i = Strings.Right(Rb.Name, 1)
         If i = 6 Then i = 6 + cmbRbCmd6.SelectedIndex
@@ -100,7 +100,7 @@ Partial Public Class MainForm
     End Sub
 
     Public Sub BorrarDetallesComandoRB(ByRef Menu() As Comandos)
-        Dim Rb As RadioButton = (From xtrolvr In boxRadial.Controls.OfType(Of RadioButton)() Where xtrolvr.Checked).FirstOrDefault
+        Dim Rb As RadioButton = (From Boton In boxRadial.Controls.OfType(Of RadioButton)() Where Boton.Checked).FirstOrDefault
         Dim i As Integer
         i = Strings.Right(Rb.Name, 1)
         If i = 6 Then i = 6 + cmbRbCmd6.SelectedIndex
@@ -278,10 +278,10 @@ Partial Public Class MainForm
     Public Sub CargarHotkeys()
         Try
             lstHotkeys.Items.Clear()
-            If MiMenu.HotHeys Is Nothing Then Exit Sub
-            ' Rows are added in array order. Other code relies on row index equal to HotHeys
+            If MiMenu.HotKeys Is Nothing Then Exit Sub
+            ' Rows are added in array order. Other code relies on row index equal to HotKeys
             ' index.
-            For Each Cmd In MiMenu.HotHeys
+            For Each Cmd In MiMenu.HotKeys
                 AnadirElementoListView(Cmd.HotKey, Cmd.Titulo, Cmd.Texto)
             Next
         Catch Ex As Exception
@@ -292,8 +292,8 @@ Partial Public Class MainForm
     Private Sub btnHotkeyAnadir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHotkeyAnadir.Click
         AgregarComandoNuevo(Texto_ES("AnadirHotkey1"), Texto_ES("AnadirHotkey2"))
         CargarHotkeys()
-        ' Selects the row matching the last element of HotHeys.
-        lstHotkeys.Items.Item(UBound(MiMenu.HotHeys)).Selected = True
+        ' Selects the row matching the last element of HotKeys.
+        lstHotkeys.Items.Item(UBound(MiMenu.HotKeys)).Selected = True
         BotonesModoHotkey(False)
         txtTitulo.Focus()
         txtTitulo.SelectAll()

@@ -48,7 +48,7 @@ Partial Public Class MainForm
         Public MenuTanquesEspecificos As MenuComandosTanqueEspecifico()
         Public MenuMapas As MenuComandosMapa()
 
-        Public HotHeys As Comandos()
+        Public HotKeys As Comandos()
 
     End Structure
 
@@ -208,8 +208,6 @@ Partial Public Class MainForm
 
 
     Private Sub btnRbCmd6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRbCmd6.Click
-        Dim ItemsNuevos As Integer
-
         AgregarComandoNuevo(Me.Texto_ES("AnadirComando"), Me.Texto_ES("AnadirHotkey2"))
 
         'Elegir el nuevo menu
@@ -217,8 +215,7 @@ Partial Public Class MainForm
 
         ' The command just added is the last entry. Selecting it raises SelectedIndexChanged,
         ' which shows that slot.
-        ItemsNuevos = Me.cmbRbCmd6.Items.Count - 1
-        Me.cmbRbCmd6.SelectedIndex = ItemsNuevos
+        Me.cmbRbCmd6.SelectedIndex = Me.cmbRbCmd6.Items.Count - 1
         Me.txtTitulo.Focus()
         ' Selecting the default title lets the user type straight over it.
         Me.txtTitulo.SelectAll()
@@ -242,8 +239,6 @@ Partial Public Class MainForm
     ''' in pixels.
     ''' </summary>
     Public Sub ConfigListView()
-        Dim TextoColumna As String
-
         With lstHotkeys
             .View = View.Details
 
@@ -255,14 +250,11 @@ Partial Public Class MainForm
 
             .Columns.Clear()
 
-            TextoColumna = "Hotkey"
-            .Columns.Add(TextoColumna, 136)
+            .Columns.Add("Hotkey", 136)
 
-            TextoColumna = "Titulo"
-            .Columns.Add(TextoColumna, 100)
+            .Columns.Add("Titulo", 100)
 
-            TextoColumna = "Texto"
-            .Columns.Add(TextoColumna, 290)
+            .Columns.Add("Texto", 290)
 
             .Items.Clear()
         End With

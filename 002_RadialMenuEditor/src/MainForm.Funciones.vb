@@ -877,12 +877,12 @@ Partial Public Class MainForm
 
         If RbTipo_HotKeys.Checked Then
 
-            If Not MiMenu.HotHeys Is Nothing Then
+            If Not MiMenu.HotKeys Is Nothing Then
 
                 ' ListView also raises SelectedIndexChanged on deselection, leaving nothing
                 ' selected; the count check covers that. ParaDetalles is not used here.
                 If lstHotkeys.SelectedIndices.Count > 0 Then _
-                     MostrarDetallesComando(MiMenu.HotHeys, lstHotkeys.SelectedIndices(0))
+                     MostrarDetallesComando(MiMenu.HotKeys, lstHotkeys.SelectedIndices(0))
 
             End If
 

@@ -66,19 +66,19 @@ Partial Public Class MainForm
         cmbCmdsAlias.Items.Clear()
         cmbCmdsAlias.Items.Add("NO ALIAS")
 
-        Dim aver As String() = ListarArchivosEn(Ruta("\Mapas", ""))
+        Dim ArchivosMapas As String() = ListarArchivosEn(Ruta("\Mapas", ""))
 
         ' With an empty folder this is ReDim(-1), an empty array, and the loop below does not run.
-        ReDim MiMenu.MenuMapas(aver.Length - 1)
+        ReDim MiMenu.MenuMapas(ArchivosMapas.Length - 1)
 
         ' The selection is read before Clear, because Clear resets it to -1.
         Dim SelecMapa As Integer = cmbMapas.SelectedIndex
         cmbMapas.Items.Clear()
 
-        For i As Integer = 0 To UBound(aver)
+        For i As Integer = 0 To UBound(ArchivosMapas)
             ' Each map is named "Map_" plus its file name as returned by SoloNombreArchivo.
-            MiMenu.MenuMapas(i).NombreMapa = "Map_" & SoloNombreArchivo(aver(i))
-            MiMenu.MenuMapas(i).ArchivoMapa = aver(i)
+            MiMenu.MenuMapas(i).NombreMapa = "Map_" & SoloNombreArchivo(ArchivosMapas(i))
+            MiMenu.MenuMapas(i).ArchivoMapa = ArchivosMapas(i)
             MiMenu.MenuMapas(i).ComandosMapa = New Comandos(5) {}
 
             cmbMapas.Items.Add(MiMenu.MenuMapas(i).NombreMapa)

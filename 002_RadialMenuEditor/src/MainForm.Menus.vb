@@ -436,12 +436,12 @@ Partial Public Class MainForm
 
         End If
         If Me.RbTipo_HotKeys.Checked = True Then
-            NuevaLong = Me.MiMenu.HotHeys.Length
-            ReDim Preserve Me.MiMenu.HotHeys(NuevaLong)
-            Me.MiMenu.HotHeys(NuevaLong).Titulo = Titulo
-            Me.MiMenu.HotHeys(NuevaLong).Texto = Texto
+            NuevaLong = Me.MiMenu.HotKeys.Length
+            ReDim Preserve Me.MiMenu.HotKeys(NuevaLong)
+            Me.MiMenu.HotKeys(NuevaLong).Titulo = Titulo
+            Me.MiMenu.HotKeys(NuevaLong).Texto = Texto
             ' New hotkey entries always start in Team chat mode.
-            Me.MiMenu.HotHeys(NuevaLong).ModoChat = "Team"
+            Me.MiMenu.HotKeys(NuevaLong).ModoChat = "Team"
         End If
     End Sub
 
