@@ -34,10 +34,10 @@ namespace WoTTweakerPlus
             Files.Clear();
             // && binds tighter than ||. Every particles/Tank/tank_collision_ entry matches even
             // under hangar. The hangar exclusion applies to the Environment entries only.
-            foreach (var x in zipFile.Cast<object>().Where(obj => !((ZipEntry)obj).Name.Contains("/hangar/") && ((ZipEntry)obj).Name.StartsWith("particles/Environment") || ((ZipEntry)obj).Name.StartsWith("particles/Tank/tank_collision_")).Select(obj => (ZipEntry)obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>().Where(e => !e.Name.Contains("/hangar/") && e.Name.StartsWith("particles/Environment") || e.Name.StartsWith("particles/Tank/tank_collision_")))
             {
-                ZipEntries.Add(x);
-                Files.Add(Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\" + x.Name.Replace("/", @"\"));
+                ZipEntries.Add(entry);
+                Files.Add(Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\" + entry.Name.Replace("/", @"\"));
             }
         } 
 

@@ -50,9 +50,8 @@ namespace WoTTweakerPlus
         {
             ZipEntries.Clear();
             Files.Clear();
-            foreach (ZipEntry entry in zipFile.Cast<object>()
-                .Where(obj => Prefixes.Any(((ZipEntry) obj).Name.StartsWith))
-                .Select(obj => (ZipEntry) obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>()
+                .Where(e => Prefixes.Any(e.Name.StartsWith)))
             {
                 ZipEntries.Add(entry);
 
@@ -133,14 +132,13 @@ namespace WoTTweakerPlus
                     System.Xml.XmlDocument doc = Utils.DecodeToXML(output);
 
                     // Remove fx layers.
-                    List<System.Xml.XmlNode> removals = doc.DocumentElement
-                        .SelectNodes("//Actions/Influx/*[starts-with(local-name(), 'fn_influx_effect')]").Cast<object>()
-                        .Cast<System.Xml.XmlNode>().ToList();
+                    List<System.Xml.XmlNode> layers = doc.DocumentElement
+                        .SelectNodes("//Actions/Influx/*[starts-with(local-name(), 'fn_influx_effect')]").Cast<System.Xml.XmlNode>().ToList();
 
-                    foreach (System.Xml.XmlNode removal in removals)
+                    foreach (System.Xml.XmlNode layer in layers)
                     {
                         // The layer element stays in place and only its target file changes.
-                        removal.InnerText = "dummy.bin";
+                        layer.InnerText = "dummy.bin";
                     }
 
                     using (var sw = new StreamWriter(output))

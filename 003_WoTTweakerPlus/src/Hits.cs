@@ -36,10 +36,9 @@ namespace WoTTweakerPlus
         {
             ZipEntries.Clear();
             Files.Clear();
-            foreach (ZipEntry entry in zipFile.Cast<object>()
-                .Where(obj => ((ZipEntry) obj).Name.StartsWith("particles/Shells_Eff") &&
-                              Prefixes.Any(((ZipEntry) obj).Name.ToLower().Contains))
-                .Select(obj => (ZipEntry) obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>()
+                .Where(e => e.Name.StartsWith("particles/Shells_Eff") &&
+                            Prefixes.Any(e.Name.ToLower().Contains)))
             {
                 ZipEntries.Add(entry);
 
@@ -126,8 +125,7 @@ namespace WoTTweakerPlus
                     // Every Actions element is emptied but kept, so the file stays structurally
                     // complete with no effects.
                     List<System.Xml.XmlNode> removals = doc.DocumentElement
-                        .SelectNodes("//Actions").Cast<object>()
-                        .Cast<System.Xml.XmlNode>().ToList();
+                        .SelectNodes("//Actions").Cast<System.Xml.XmlNode>().ToList();
 
                     foreach (System.Xml.XmlNode removal in removals)
                     {
@@ -205,10 +203,9 @@ namespace WoTTweakerPlus
         {
             ZipEntries.Clear();
             Files.Clear();
-            foreach (ZipEntry entry in zipFile.Cast<object>()
-                .Where(obj => ((ZipEntry) obj).Name.StartsWith("particles/Shells_Eff") &&
-                              Prefixes.Any(((ZipEntry) obj).Name.Contains))
-                .Select(obj => (ZipEntry) obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>()
+                .Where(e => e.Name.StartsWith("particles/Shells_Eff") &&
+                            Prefixes.Any(e.Name.Contains)))
             {
                 ZipEntries.Add(entry);
 
@@ -294,8 +291,7 @@ namespace WoTTweakerPlus
 
                     // Empties each Actions element while keeping the element itself.
                     List<System.Xml.XmlNode> removals = doc.DocumentElement
-                        .SelectNodes("//Actions").Cast<object>()
-                        .Cast<System.Xml.XmlNode>().ToList();
+                        .SelectNodes("//Actions").Cast<System.Xml.XmlNode>().ToList();
 
                     foreach (System.Xml.XmlNode removal in removals)
                     {
@@ -378,10 +374,9 @@ namespace WoTTweakerPlus
         {
             ZipEntries.Clear();
             Files.Clear();
-            foreach (ZipEntry entry in zipFile.Cast<object>()
-                .Where(obj => ((ZipEntry) obj).Name.StartsWith("particles/Tank/destruction") &&
-                              Prefixes.Any(((ZipEntry) obj).Name.Contains))
-                .Select(obj => (ZipEntry) obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>()
+                .Where(e => e.Name.StartsWith("particles/Tank/destruction") &&
+                            Prefixes.Any(e.Name.Contains)))
             {
                 ZipEntries.Add(entry);
 
@@ -473,8 +468,7 @@ namespace WoTTweakerPlus
 
                     // Every Actions element is emptied but kept in the document.
                     List<System.Xml.XmlNode> removals = doc.DocumentElement
-                        .SelectNodes("//Actions").Cast<object>()
-                        .Cast<System.Xml.XmlNode>().ToList();
+                        .SelectNodes("//Actions").Cast<System.Xml.XmlNode>().ToList();
 
                     foreach (System.Xml.XmlNode removal in removals)
                     {

@@ -37,11 +37,11 @@ namespace WoTTweakerPlus
             Files.Clear();
             // Keeps entries under particles/Shells_Eff whose lowercased name contains a prefix,
             // e.g. "particles/Shells_Eff/StoneHit_a.xml".
-            foreach (var x in zipFile.Cast<object>().Where(obj => ((ZipEntry)obj).Name.StartsWith("particles/Shells_Eff") && Prefixes.Any(((ZipEntry)obj).Name.ToLower().Contains)).Select(obj => (ZipEntry)obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>().Where(e => e.Name.StartsWith("particles/Shells_Eff") && Prefixes.Any(e.Name.ToLower().Contains)))
             {
-                ZipEntries.Add(x);
+                ZipEntries.Add(entry);
                 // Mirrors the package path under res_mods\<version>, turning '/' into '\'.
-                Files.Add(Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\" + x.Name.Replace("/", @"\"));
+                Files.Add(Folder.CurrentFolder + @"\res_mods\" + App.fullVersion + @"\" + entry.Name.Replace("/", @"\"));
             }
         } 
 

@@ -31,11 +31,11 @@ namespace WoTTweakerPlus
             Files.Clear();
             // Keeps only package entries whose name starts with a listed prefix; each match gives
             // one entry and one matching target path at the same index.
-            foreach (ZipEntry obj in zipFile.Cast<object>().Where(obj => Prefixes.Any(((ZipEntry) obj).Name.StartsWith)).Select(obj => (ZipEntry) obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>().Where(e => Prefixes.Any(e.Name.StartsWith)))
             {
-                ZipEntries.Add(obj);
+                ZipEntries.Add(entry);
                 Files.Add(Folder.CurrentFolder + "\\res_mods\\" +
-                          App.fullVersion + "\\"+ obj.Name.Replace("/", "\\"));
+                          App.fullVersion + "\\"+ entry.Name.Replace("/", "\\"));
             }
         }
 

@@ -69,9 +69,9 @@ namespace WoTTweakerPlus
                     // its child may have been removed.
                     for (int i = resource.Folders.Length; i > 0; i--)
                     {
-                        string dirinfo = (folder + @"\" + string.Join(@"\", resource.Folders.Take(i).ToArray())).Replace(@"\\",@"\");
-                        if (Directory.Exists(dirinfo) && Directory.GetFileSystemEntries(dirinfo).Length == 0)
-                            Directory.Delete(dirinfo);
+                        string folderPath = (folder + @"\" + string.Join(@"\", resource.Folders.Take(i).ToArray())).Replace(@"\\",@"\");
+                        if (Directory.Exists(folderPath) && Directory.GetFileSystemEntries(folderPath).Length == 0)
+                            Directory.Delete(folderPath);
                     }
                 }
                 else

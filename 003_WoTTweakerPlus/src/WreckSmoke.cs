@@ -34,9 +34,8 @@ namespace WoTTweakerPlus
         {
             ZipEntries.Clear();
             Files.Clear();
-            foreach (ZipEntry entry in zipFile.Cast<object>()
-                .Where(obj => Prefixes.Any(((ZipEntry) obj).Name.StartsWith))
-                .Select(obj => (ZipEntry) obj))
+            foreach (ZipEntry entry in zipFile.Cast<ZipEntry>()
+                .Where(e => Prefixes.Any(e.Name.StartsWith)))
             {
                 ZipEntries.Add(entry);
 
@@ -128,8 +127,7 @@ namespace WoTTweakerPlus
 
                     // Remove wreck smoke layers, keeping source and tint shader.
                     List<System.Xml.XmlNode> wreckRemovals = doc.DocumentElement
-                        .SelectNodes("//Actions/*").Cast<object>()
-                        .Cast<System.Xml.XmlNode>().ToList();
+                        .SelectNodes("//Actions/*").Cast<System.Xml.XmlNode>().ToList();
 
                     // The names are compared in lower case, so "Source" and "TintShader" are kept
                     // as well.
@@ -146,8 +144,7 @@ namespace WoTTweakerPlus
 
                     // Remove wreck sparks
                     List<System.Xml.XmlNode> sparkRemovals = doc.DocumentElement
-                        .SelectNodes("//*[starts-with(local-name(), 'spark')]/Actions/*").Cast<object>()
-                        .Cast<System.Xml.XmlNode>().ToList();
+                        .SelectNodes("//*[starts-with(local-name(), 'spark')]/Actions/*").Cast<System.Xml.XmlNode>().ToList();
 
                     foreach (System.Xml.XmlNode removal in sparkRemovals)
                     {
