@@ -17,7 +17,7 @@ namespace ModelBuilder {
         /// <summary>
         /// Shared by all parallel workers in processPackages.
         /// </summary>
-        public static Decrypt FD = new Decrypt();
+        public static Decrypt decrypt = new Decrypt();
         /// <summary>
         /// Keyed by texture set folder name; each value lists the tank folder names found under
         /// that set's nation folders.
@@ -122,9 +122,9 @@ namespace ModelBuilder {
                 // string dictionary is read.
                 if (reader.ReadInt32() == 1654738501) {
                     reader.ReadSByte();
-                    List<string> dictionary = FD.readDictionary(reader);
+                    List<string> dictionary = decrypt.readDictionary(reader);
                     XmlNode root = doc.CreateNode(XmlNodeType.Element, fileName, "");
-                    FD.readElement(reader, root, doc, dictionary);
+                    decrypt.readElement(reader, root, doc, dictionary);
                     doc.AppendChild(root);
                     string xml = Utils.FormatXml(doc.OuterXml);
                     if (path.EndsWith(".visual_processed")) {
